@@ -160,7 +160,7 @@ Friend Class Main_Renamed
                         y.SubItems.Add(z)
                         z = New ListViewItem.ListViewSubItem(y, New String("0", 15 - Len(Str(x.Size))) & x.Size)
                         y.SubItems.Add(z)
-                        z = New ListViewItem.ListViewSubItem(y, Fi.Substring(Fi.LastIndexOf("\") + 1))
+                        z = New ListViewItem.ListViewSubItem(y, IO.Path.GetFileName(Fi))
                         y.SubItems.Add(z)
                         List.Items.Add(y)
                     End If
