@@ -292,7 +292,7 @@ Friend Class Main_Renamed
         System.IO.File.Copy(TempFile, TempFile & "(" & NomPreview & ")." & ExtPreview, True)
         Retour = MsgBox("Copie Terminé : " & TempFile & "(" & NomPreview & ")." & ExtPreview)
         If System.IO.File.Exists(TempFile & "(" & NomPreview & ")." & ExtPreview) Then
-            System.Diagnostics.Process.Start(Templ)
+            CreateObject("WScript.Shell").Run(Templ)
         End If
     End Sub
     ''' <summary>
