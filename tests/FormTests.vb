@@ -132,9 +132,13 @@ Public Class FormTests
         Assert.Equal({"Pas de fichiers a effacer."}, Messages(Sub() form.BClearTemp.PerformClick()))
     End Sub
 
-    Private Function Preview(ByVal name As String) As List(Of String)
+    ''' <summary>
+    ''' Go Preview on a download named name, its row selected, after setUp has set the form.
+    ''' </summary>
+    Private Function Preview(ByVal name As String, Optional ByVal setUp As Action(Of Main_Renamed) = Nothing) As List(Of String)
         Download("001.part", name, "partial data")
         Dim form = Show()
+        If setUp IsNot Nothing Then setUp(form)
         form.List.Items(0).Selected = True
         Return Messages(Sub() form.Cmd_Go.PerformClick())
     End Function
@@ -158,35 +162,27 @@ Public Class FormTests
         ' A tool that echoes its arguments and takes the partial data as the preview.
         IO.File.WriteAllText(IO.Path.Combine(Folder, "AviPreviewC.exe"), "#!/bin/sh" & vbLf & "echo ""$@""" & vbLf & "cp ""$1"" ""$2""" & vbLf)
         Process.Start("chmod", "+x AviPreviewC.exe").WaitForExit()
-        Download("001.part", "Movie.divx", "partial data")
-        Dim form = Show()
-        form.Chk_Resolution.Checked = True
-        form.Txt_Horizontal.Text = "320"
-        form.Txt_Vertical.Text = "240"
-        form.List.Items(0).Selected = True
-        Assert.Empty(Messages(Sub() form.Cmd_Go.PerformClick()))
+        Assert.Empty(Preview("Movie.divx", Sub(form)
+                                               form.Chk_Resolution.Checked = True
+                                               form.Txt_Horizontal.Text = "320"
+                                               form.Txt_Vertical.Text = "240"
+                                           End Sub))
         Assert.Equal("001.part 001.part(Movie.divx).avi -n 20 -a -h 320 -v 240", IO.File.ReadAllText("001.part-preview.Log").Trim())
         Assert.Equal("001.part(Movie.divx).avi", OpenedFile())
     End Sub
 
     <Fact>
     Public Sub ForcedCopyPreviewsAnyExtension()
-        Download("001.part", "notes.txt", "partial data")
-        Dim form = Show()
-        form.Chk_Force.Checked = True
-        form.List.Items(0).Selected = True
-        Assert.Equal({"Copie Terminé : 001.part(notes.txt).txt"}, Messages(Sub() form.Cmd_Go.PerformClick()))
+        Assert.Equal({"Copie Terminé : 001.part(notes.txt).txt"}, Preview("notes.txt", Sub(form) form.Chk_Force.Checked = True))
         Assert.Equal("partial data", IO.File.ReadAllText("001.part(notes.txt).txt"))
     End Sub
 
     <Fact>
     Public Sub ResolutionWithAnEmptyFieldRunsNothing()
-        Download("001.part", "Movie.avi", "partial data")
-        Dim form = Show()
-        form.Chk_Resolution.Checked = True
-        form.Txt_Horizontal.Text = "320"
-        form.List.Items(0).Selected = True
-        Assert.Equal({"Error specify resolution."}, Messages(Sub() form.Cmd_Go.PerformClick()))
+        Assert.Equal({"Error specify resolution."}, Preview("Movie.avi", Sub(form)
+                                                                             form.Chk_Resolution.Checked = True
+                                                                             form.Txt_Horizontal.Text = "320"
+                                                                         End Sub))
         Assert.False(IO.File.Exists("001.part-preview.Log"))
     End Sub
 
