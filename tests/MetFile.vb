@@ -17,7 +17,7 @@ Module MetFile
     End Function
 
     ''' <summary>
-    ''' The newer format: &amp;HE0, date, ID, partial hashes (hash i is 16 bytes of i + 1), tags.
+    ''' The newer format: &amp;HE0, date, ID, partial hashes (the i-th is 16 bytes of i), tags.
     ''' </summary>
     Function Mule(ByVal hashes As Integer, ByVal ParamArray tags()() As Byte) As Byte()
         Return Bytes(Sub(w)
