@@ -59,12 +59,17 @@ Public Class FormTests
         Return texts
     End Function
 
+    ''' <summary>
+    ''' What the opener was handed, once its line is whole: the opener runs on without being waited for.
+    ''' </summary>
     Private Shared Function OpenedFile() As String
         Dim waited = Stopwatch.StartNew()
-        Do Until IO.File.Exists(Opened) OrElse waited.ElapsedMilliseconds > 5000
+        Dim text = ""
+        Do Until text.EndsWith(vbLf) OrElse waited.ElapsedMilliseconds > 5000
             Threading.Thread.Sleep(50)
+            If IO.File.Exists(Opened) Then text = IO.File.ReadAllText(Opened)
         Loop
-        Return IO.File.ReadAllText(Opened).Trim()
+        Return text.Trim()
     End Function
 
     Private Shared Sub ClickColumn(ByVal list As ListView, ByVal column As Integer)
@@ -175,6 +180,7 @@ Public Class FormTests
     Public Sub ForcedCopyPreviewsAnyExtension()
         Assert.Equal({"Copie Terminé : 001.part(notes.txt).txt"}, Preview("notes.txt", Sub(form) form.Chk_Force.Checked = True))
         Assert.Equal("partial data", IO.File.ReadAllText("001.part(notes.txt).txt"))
+        Assert.Equal("001.part(notes.txt).txt", OpenedFile())
     End Sub
 
     <Fact>
