@@ -69,9 +69,9 @@ Friend Class Main_Renamed
         If List.SelectedItems.Count = 0 Then Exit Sub
         Dim strPath As String
         ' The TempFile column holds the ".met" name. Dropping its last four characters gives the
-        ' data file beside it, e.g. "001.part.met" becomes "001.part".
+        ' data file beside it in AppPath, e.g. "001.part.met" becomes AppPath & "001.part".
         strPath = List.Items(List.SelectedItems(0).Index).SubItems(4).Text
-        strPath = Strings.Left(strPath, strPath.Length - 4)
+        strPath = AppPath & Strings.Left(strPath, strPath.Length - 4)
         ' Forced mode skips the extension checks. Copy keeps the file's own extension.
         If Chk_Force.Checked = True Then
             If RCopy.Checked = True Then

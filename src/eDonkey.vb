@@ -66,6 +66,9 @@ Class eDonkeyPartFile
     Private mvarTotalMissing As Integer
     Private mvarFirstGap As Integer
     Private mvarBlockComplete As Integer
+    ' The bytes that each partial hash covers. BlockComplete counts the whole blocks before the
+    ' first gap.
+    Private Const BlockSize As Integer = 9728000
 
     Public Function GetInfosMule(ByRef FileName As String) As Boolean
         Dim iFileNumber As Short
@@ -146,7 +149,7 @@ Class eDonkeyPartFile
         ' before the tags.
         FileGet(iFileNumber, bTmp2Bytes, -1)
         iCounter = iCounter + 2
-        iNumberMetaTags = bTmp2Bytes(0) + bTmp2Bytes(1) * 16
+        iNumberMetaTags = bTmp2Bytes(0) + bTmp2Bytes(1) * 256
         mvarNumberPartialHashes = iNumberMetaTags
 
         ' With no partial hashes the read stops here and returns False, so the name, size and gaps
@@ -171,7 +174,7 @@ Class eDonkeyPartFile
 
         iValue = 0
         For iCounterGap = 0 To 3
-            iValue = iValue + bNumberMetaTags(iCounterGap) * 16 ^ (iCounterGap)
+            iValue = iValue + bNumberMetaTags(iCounterGap) * 256 ^ (iCounterGap)
         Next iCounterGap
         'number of metatag
         mvarNumberMetaTags = iValue
@@ -184,7 +187,7 @@ Class eDonkeyPartFile
             ReDim bTmp2Bytes(1)
             FileGet(iFileNumber, bTmp2Bytes, -1)
             iCounter = iCounter + 3
-            iLenMetaTag = bTmp2Bytes(0) + bTmp2Bytes(1) * 16 'taille metatag
+            iLenMetaTag = bTmp2Bytes(0) + bTmp2Bytes(1) * 256 'taille metatag
             ReDim bValueMetaTag(0 To iLenMetaTag - 1)
             FileGet(iFileNumber, bValueMetaTag, -1)
             iCounter = iCounter + iLenMetaTag
@@ -192,7 +195,7 @@ Class eDonkeyPartFile
                 ReDim btmp2(1)
                 FileGet(iFileNumber, btmp2, -1)
                 iCounter = iCounter + 2
-                iLenValueMetaTag = btmp2(0) + btmp2(1) * 16 'taille de la valeur
+                iLenValueMetaTag = btmp2(0) + btmp2(1) * 256 'taille de la valeur
                 ReDim bTestBuffer(0 To iLenValueMetaTag - 1)
                 FileGet(iFileNumber, bTestBuffer, -1)
                 iCounter = iCounter + iLenValueMetaTag
@@ -267,7 +270,7 @@ Class eDonkeyPartFile
 
         mvarTotalMissing = iTotalMissing
         mvarFirstGap = iFirstGapStart
-        mvarBlockComplete = Int(iFirstGapStart / iCounterGap)
+        mvarBlockComplete = Int(iFirstGapStart / BlockSize)
 
         FileClose(iFileNumber)
         GetInfosMule = True
@@ -350,7 +353,7 @@ ErrorPartFileMule:
 
         iValue = 0
         For iCounterGap = 0 To 3
-            iValue = iValue + bNumberMetaTags(iCounterGap) * 16 ^ (iCounterGap)
+            iValue = iValue + bNumberMetaTags(iCounterGap) * 256 ^ (iCounterGap)
         Next iCounterGap
         'number of metatag
         mvarNumberMetaTags = iValue
@@ -360,7 +363,7 @@ ErrorPartFileMule:
             ReDim bTmp2Bytes(1)
             FileGet(iFileNumber, bTmp2Bytes, -1)
             iCounter = iCounter + 3
-            iLenMetaTag = bTmp2Bytes(0) + bTmp2Bytes(1) * 16 'taille metatag
+            iLenMetaTag = bTmp2Bytes(0) + bTmp2Bytes(1) * 256 'taille metatag
             ReDim bValueMetaTag(0 To iLenMetaTag - 1)
             FileGet(iFileNumber, bValueMetaTag, -1)
             iCounter = iCounter + iLenMetaTag
@@ -368,7 +371,7 @@ ErrorPartFileMule:
                 ReDim btmp2(1)
                 FileGet(iFileNumber, btmp2, -1)
                 iCounter = iCounter + 2
-                iLenValueMetaTag = btmp2(0) + btmp2(1) * 16 'taille de la valeur
+                iLenValueMetaTag = btmp2(0) + btmp2(1) * 256 'taille de la valeur
                 ReDim bTestBuffer(0 To iLenValueMetaTag - 1)
                 FileGet(iFileNumber, bTestBuffer, -1)
                 iCounter = iCounter + iLenValueMetaTag
@@ -439,7 +442,7 @@ ErrorPartFileMule:
 
         mvarTotalMissing = iTotalMissing
         mvarFirstGap = iFirstGapStart
-        mvarBlockComplete = Int(iFirstGapStart / iCounterGap)
+        mvarBlockComplete = Int(iFirstGapStart / BlockSize)
 
         FileClose(iFileNumber)
         GetInfos = True

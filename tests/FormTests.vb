@@ -138,21 +138,27 @@ Public Class FormTests
     End Sub
 
     ''' <summary>
-    ''' Go Preview on a download named name, its row selected, after setUp has set the form.
+    ''' Go Preview on a download named name, its row selected, after setUp has set the form, clicked
+    ''' from another current folder.
     ''' </summary>
     Private Function Preview(ByVal name As String, Optional ByVal setUp As Action(Of Main_Renamed) = Nothing) As List(Of String)
         Download("001.part", name, "partial data")
         Dim form = Show()
         If setUp IsNot Nothing Then setUp(form)
         form.List.Items(0).Selected = True
-        Return Messages(Sub() form.Cmd_Go.PerformClick())
+        Environment.CurrentDirectory = IO.Path.GetTempPath()
+        Try
+            Return Messages(Sub() form.Cmd_Go.PerformClick())
+        Finally
+            Environment.CurrentDirectory = Folder
+        End Try
     End Function
 
     <Fact>
     Public Sub CopyPreviewCopiesAndOpensThePartialData()
-        Assert.Equal({"Copie Terminé : 001.part(song.mp3).mp3"}, Preview("song.mp3"))
+        Assert.Equal({"Copie Terminé : " & Folder & "\001.part(song.mp3).mp3"}, Preview("song.mp3"))
         Assert.Equal("partial data", IO.File.ReadAllText("001.part(song.mp3).mp3"))
-        Assert.Equal("001.part(song.mp3).mp3", OpenedFile())
+        Assert.Equal(Folder & "/001.part(song.mp3).mp3", OpenedFile())
     End Sub
 
     <Fact>
@@ -172,15 +178,15 @@ Public Class FormTests
                                                form.Txt_Horizontal.Text = "320"
                                                form.Txt_Vertical.Text = "240"
                                            End Sub))
-        Assert.Equal("001.part 001.part(Movie.divx).avi -n 20 -a -h 320 -v 240", IO.File.ReadAllText("001.part-preview.Log").Trim())
-        Assert.Equal("001.part(Movie.divx).avi", OpenedFile())
+        Assert.Equal(Folder & "/001.part " & Folder & "/001.part(Movie.divx).avi -n 20 -a -h 320 -v 240", IO.File.ReadAllText("001.part-preview.Log").Trim())
+        Assert.Equal(Folder & "/001.part(Movie.divx).avi", OpenedFile())
     End Sub
 
     <Fact>
     Public Sub ForcedCopyPreviewsAnyExtension()
-        Assert.Equal({"Copie Terminé : 001.part(notes.txt).txt"}, Preview("notes.txt", Sub(form) form.Chk_Force.Checked = True))
+        Assert.Equal({"Copie Terminé : " & Folder & "\001.part(notes.txt).txt"}, Preview("notes.txt", Sub(form) form.Chk_Force.Checked = True))
         Assert.Equal("partial data", IO.File.ReadAllText("001.part(notes.txt).txt"))
-        Assert.Equal("001.part(notes.txt).txt", OpenedFile())
+        Assert.Equal(Folder & "/001.part(notes.txt).txt", OpenedFile())
     End Sub
 
     <Fact>

@@ -48,6 +48,18 @@ Public Class PartFileTests
     End Sub
 
     <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub CountsAndLengthsPastOneByteAndCompleteBlocks(ByVal older As Boolean)
+        Dim name = New String("a"c, 300) & ".avi"
+        Dim tags = {TextTag(1, name), NumberTag(Chr(9) & "0", 2 * 9728000 + 5), NumberTag(Chr(10) & "0", 3 * 9728000)}.
+            Concat(Enumerable.Repeat(NumberTag(Chr(&H13), 1), 300)).ToArray()
+        Dim part = Read(If(older, Old(tags), Mule(1, tags)), older)
+        Assert.Equal({"303", name, "2"}, {CStr(part.NumberMetaTags), part.FileName, CStr(part.BlockComplete)})
+        Assert.Equal(0, Read(If(older, Old(), Mule(1)), older).NumberMetaTags)
+    End Sub
+
+    <Theory>
     <InlineData(0, "Low", "Looking...")>
     <InlineData(1, "Normal", "Paused")>
     <InlineData(2, "High", "Unknown Status 2")>
