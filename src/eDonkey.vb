@@ -75,19 +75,19 @@ Class eDonkeyPartFile
         Dim iCounter As Integer
         Dim iCounterGap As Integer
         Dim bCounter As Byte
-        Dim bTestBuffer() As Byte
+        Dim bValueMetaTag() As Byte
         Dim bNumberMetaTags() As Byte
         Dim bTmp4Bytes() As Byte
         Dim bTmp16Bytes() As Byte
-        Dim bValueMetaTag() As Byte
+        Dim bNameMetaTag() As Byte
         Dim bTmp2Bytes() As Byte
         Dim btmp2() As Byte
         Dim iLenMetaTag As Integer
         Dim iLenValueMetaTag As Integer
         Dim bFirstMetaTag As Byte
-        Dim iNumberMetaTags As Integer
+        Dim iNumberPartialHashes As Integer
         Dim oGap As New eDonkeyFileGap
-        Dim iValue As Integer
+        Dim iNumberMetaTags As Integer
         Dim iFirstGapStart As Integer
         Dim iGapStart As Integer
         Dim iGapMissing As Integer
@@ -149,8 +149,8 @@ Class eDonkeyPartFile
         ' before the tags.
         FileGet(iFileNumber, bTmp2Bytes, -1)
         iCounter = iCounter + 2
-        iNumberMetaTags = bTmp2Bytes(0) + bTmp2Bytes(1) * 256
-        mvarNumberPartialHashes = iNumberMetaTags
+        iNumberPartialHashes = bTmp2Bytes(0) + bTmp2Bytes(1) * 256
+        mvarNumberPartialHashes = iNumberPartialHashes
 
         ' With no partial hashes the read stops here and returns False, so the name, size and gaps
         ' stay empty.
@@ -159,8 +159,8 @@ Class eDonkeyPartFile
             FileClose(iFileNumber)
             Exit Function
         End If
-        Dim iPartialHash(0 To iNumberMetaTags - 1)
-        For iCounterGap = 0 To iNumberMetaTags - 1
+        Dim iPartialHash(0 To iNumberPartialHashes - 1)
+        For iCounterGap = 0 To iNumberPartialHashes - 1
             ' bTmp16Bytes keeps its 16-byte size from the ReDim above, so each read takes exactly
             ' one hash.
             FileGet(iFileNumber, bTmp16Bytes, -1)
@@ -172,95 +172,95 @@ Class eDonkeyPartFile
         FileGet(iFileNumber, bNumberMetaTags, -1)
         iCounter = iCounter + 4
 
-        iValue = 0
+        iNumberMetaTags = 0
         For iCounterGap = 0 To 3
-            iValue = iValue + bNumberMetaTags(iCounterGap) * 256 ^ (iCounterGap)
+            iNumberMetaTags = iNumberMetaTags + bNumberMetaTags(iCounterGap) * 256 ^ (iCounterGap)
         Next iCounterGap
         'number of metatag
-        mvarNumberMetaTags = iValue
+        mvarNumberMetaTags = iNumberMetaTags
 
         ' Each tag is a type byte, a two-byte name length and the name. Type 2 adds a two-byte
         ' length and a string, and type 3 adds four bytes. For any other type no value is read,
         ' and the next tag read starts right after the name.
-        For iCounterGap = 0 To iValue - 1 'total metatag
+        For iCounterGap = 0 To iNumberMetaTags - 1 'total metatag
             FileGet(iFileNumber, bFirstMetaTag, -1)
             ReDim bTmp2Bytes(1)
             FileGet(iFileNumber, bTmp2Bytes, -1)
             iCounter = iCounter + 3
             iLenMetaTag = bTmp2Bytes(0) + bTmp2Bytes(1) * 256 'taille metatag
-            ReDim bValueMetaTag(0 To iLenMetaTag - 1)
-            FileGet(iFileNumber, bValueMetaTag, -1)
+            ReDim bNameMetaTag(0 To iLenMetaTag - 1)
+            FileGet(iFileNumber, bNameMetaTag, -1)
             iCounter = iCounter + iLenMetaTag
             If bFirstMetaTag = &H2 Then 'bFirstMetaTag = H2
                 ReDim btmp2(1)
                 FileGet(iFileNumber, btmp2, -1)
                 iCounter = iCounter + 2
                 iLenValueMetaTag = btmp2(0) + btmp2(1) * 256 'taille de la valeur
-                ReDim bTestBuffer(0 To iLenValueMetaTag - 1)
-                FileGet(iFileNumber, bTestBuffer, -1)
+                ReDim bValueMetaTag(0 To iLenValueMetaTag - 1)
+                FileGet(iFileNumber, bValueMetaTag, -1)
                 iCounter = iCounter + iLenValueMetaTag
                 If iLenMetaTag = 1 Then
-                    Select Case bValueMetaTag(0)
+                    Select Case bNameMetaTag(0)
                         Case &H1
                             'file name
-                            mvarFileName = PrintByte(bTestBuffer)
+                            mvarFileName = PrintByte(bValueMetaTag)
                         Case &H3
                             'file type
-                            mvarFileType = PrintByte(bTestBuffer)
+                            mvarFileType = PrintByte(bValueMetaTag)
                         Case &H4
                             'file format
-                            mvarFileFormat = PrintByte(bTestBuffer)
+                            mvarFileFormat = PrintByte(bValueMetaTag)
                         Case &H12
                             'temporary file name
-                            mvarTempFileName = PrintByte(bTestBuffer)
+                            mvarTempFileName = PrintByte(bValueMetaTag)
                     End Select
                 End If
             ElseIf bFirstMetaTag = &H3 Then 'bFirstMetaTag = H3
-                ReDim bTestBuffer(3)
-                FileGet(iFileNumber, bTestBuffer, -1)
+                ReDim bValueMetaTag(3)
+                FileGet(iFileNumber, bValueMetaTag, -1)
                 iCounter = iCounter + 4
                 If iLenMetaTag = 1 Then
-                    Select Case bValueMetaTag(0)
+                    Select Case bNameMetaTag(0)
                         Case &H2
                             'file size
-                            mvarSize = ValueHex(PrintHexByte(bTestBuffer))
+                            mvarSize = ValueHex(PrintHexByte(bValueMetaTag))
                         ' SizeCopied is read from its own tag, not computed from the gaps.
                         Case &H8
                             'number of byte already copied
-                            mvarSizeCopied = ValueHex(PrintHexByte(bTestBuffer))
+                            mvarSizeCopied = ValueHex(PrintHexByte(bValueMetaTag))
                         Case &H13
                             'priority
-                            mvarPriority = GetPriority(bTestBuffer)
+                            mvarPriority = GetPriority(bValueMetaTag)
                         Case &H14
                             'status
-                            mvarStatus = GetStatus(bTestBuffer)
+                            mvarStatus = GetStatus(bValueMetaTag)
                     End Select
                 Else
-                    Select Case bValueMetaTag(0)
+                    Select Case bNameMetaTag(0)
                         Case &H9
                             'gap start & number
                             If iLenMetaTag = 2 Then
                                 ' For name lengths other than 2 or 3 no new object is made, and
                                 ' oGap keeps the previous gap.
                                 oGap = New eDonkeyFileGap
-                                oGap.GapStart = ValueHex(PrintHexByte(bTestBuffer))
+                                oGap.GapStart = ValueHex(PrintHexByte(bValueMetaTag))
                                 ' The second name byte is taken as an ASCII digit character. With
                                 ' three name bytes, the two characters together form the number.
-                                oGap.GapNumber = Val(Chr(bValueMetaTag(1)))
+                                oGap.GapNumber = Val(Chr(bNameMetaTag(1)))
                             ElseIf iLenMetaTag = 3 Then
                                 oGap = New eDonkeyFileGap
-                                oGap.GapStart = ValueHex(PrintHexByte(bTestBuffer))
-                                oGap.GapNumber = CInt(Chr(bValueMetaTag(1)) + Chr(bValueMetaTag(2)))
+                                oGap.GapStart = ValueHex(PrintHexByte(bValueMetaTag))
+                                oGap.GapNumber = CInt(Chr(bNameMetaTag(1)) + Chr(bNameMetaTag(2)))
                             End If
-                            iGapStart = ValueHex(PrintHexByte(bTestBuffer))
+                            iGapStart = ValueHex(PrintHexByte(bValueMetaTag))
                             If iGapStart < iFirstGapStart Then
                                 iFirstGapStart = iGapStart 'test premier gap
                             End If
                         Case &HA
                             'gap end
-                            iGapMissing = ValueHex(PrintHexByte(bTestBuffer)) - iGapStart
+                            iGapMissing = ValueHex(PrintHexByte(bValueMetaTag)) - iGapStart
                             iTotalMissing = iTotalMissing + iGapMissing
-                            oGap.GapEnd = ValueHex(PrintHexByte(bTestBuffer))
+                            oGap.GapEnd = ValueHex(PrintHexByte(bValueMetaTag))
                             oGap.GapBytesMissing = iGapMissing
                             mvarGaps.Add(oGap)
                     End Select
@@ -284,18 +284,18 @@ ErrorPartFileMule:
         Dim iCounter As Integer
         Dim iCounterGap As Integer
         Dim bCounter As Byte
-        Dim bTestBuffer() As Byte
+        Dim bValueMetaTag() As Byte
         Dim bNumberMetaTags() As Byte
         Dim bTmp4Bytes() As Byte
         Dim bTmp16Bytes() As Byte
-        Dim bValueMetaTag() As Byte
+        Dim bNameMetaTag() As Byte
         Dim bTmp2Bytes() As Byte
         Dim btmp2() As Byte
         Dim iLenMetaTag As Integer
         Dim iLenValueMetaTag As Integer
         Dim bFirstMetaTag As Byte
         Dim oGap As New eDonkeyFileGap
-        Dim iValue As Integer
+        Dim iNumberMetaTags As Integer
         Dim iFirstGapStart As Integer
         Dim iGapStart As Integer
         Dim iGapMissing As Integer
@@ -351,88 +351,88 @@ ErrorPartFileMule:
         FileGet(iFileNumber, bNumberMetaTags, -1)
         iCounter = iCounter + 4
 
-        iValue = 0
+        iNumberMetaTags = 0
         For iCounterGap = 0 To 3
-            iValue = iValue + bNumberMetaTags(iCounterGap) * 256 ^ (iCounterGap)
+            iNumberMetaTags = iNumberMetaTags + bNumberMetaTags(iCounterGap) * 256 ^ (iCounterGap)
         Next iCounterGap
         'number of metatag
-        mvarNumberMetaTags = iValue
+        mvarNumberMetaTags = iNumberMetaTags
 
-        For iCounterGap = 0 To iValue - 1 'total metatag
+        For iCounterGap = 0 To iNumberMetaTags - 1 'total metatag
             FileGet(iFileNumber, bFirstMetaTag, -1)
             ReDim bTmp2Bytes(1)
             FileGet(iFileNumber, bTmp2Bytes, -1)
             iCounter = iCounter + 3
             iLenMetaTag = bTmp2Bytes(0) + bTmp2Bytes(1) * 256 'taille metatag
-            ReDim bValueMetaTag(0 To iLenMetaTag - 1)
-            FileGet(iFileNumber, bValueMetaTag, -1)
+            ReDim bNameMetaTag(0 To iLenMetaTag - 1)
+            FileGet(iFileNumber, bNameMetaTag, -1)
             iCounter = iCounter + iLenMetaTag
             If bFirstMetaTag = &H2 Then 'bFirstMetaTag = H2
                 ReDim btmp2(1)
                 FileGet(iFileNumber, btmp2, -1)
                 iCounter = iCounter + 2
                 iLenValueMetaTag = btmp2(0) + btmp2(1) * 256 'taille de la valeur
-                ReDim bTestBuffer(0 To iLenValueMetaTag - 1)
-                FileGet(iFileNumber, bTestBuffer, -1)
+                ReDim bValueMetaTag(0 To iLenValueMetaTag - 1)
+                FileGet(iFileNumber, bValueMetaTag, -1)
                 iCounter = iCounter + iLenValueMetaTag
                 If iLenMetaTag = 1 Then
-                    Select Case bValueMetaTag(0)
+                    Select Case bNameMetaTag(0)
                         Case &H1
                             'file name
-                            mvarFileName = PrintByte(bTestBuffer)
+                            mvarFileName = PrintByte(bValueMetaTag)
                         Case &H3
                             'file type
-                            mvarFileType = PrintByte(bTestBuffer)
+                            mvarFileType = PrintByte(bValueMetaTag)
                         Case &H4
                             'file format
-                            mvarFileFormat = PrintByte(bTestBuffer)
+                            mvarFileFormat = PrintByte(bValueMetaTag)
                         Case &H12
                             'temporary file name
-                            mvarTempFileName = PrintByte(bTestBuffer)
+                            mvarTempFileName = PrintByte(bValueMetaTag)
                     End Select
                 End If
             ElseIf bFirstMetaTag = &H3 Then 'bFirstMetaTag = H3
-                ReDim bTestBuffer(3)
-                FileGet(iFileNumber, bTestBuffer, -1)
+                ReDim bValueMetaTag(3)
+                FileGet(iFileNumber, bValueMetaTag, -1)
                 iCounter = iCounter + 4
                 If iLenMetaTag = 1 Then
-                    Select Case bValueMetaTag(0)
+                    Select Case bNameMetaTag(0)
                         Case &H2
                             'file size
-                            mvarSize = ValueHex(PrintHexByte(bTestBuffer))
+                            mvarSize = ValueHex(PrintHexByte(bValueMetaTag))
                         ' SizeCopied is read from its own tag, not computed from the gaps.
                         Case &H8
                             'number of byte already copied
-                            mvarSizeCopied = ValueHex(PrintHexByte(bTestBuffer))
+                            mvarSizeCopied = ValueHex(PrintHexByte(bValueMetaTag))
                         Case &H13
                             'priority
-                            mvarPriority = GetPriority(bTestBuffer)
+                            mvarPriority = GetPriority(bValueMetaTag)
                         Case &H14
                             'status
-                            mvarStatus = GetStatus(bTestBuffer)
+                            mvarStatus = GetStatus(bValueMetaTag)
                     End Select
                 Else
-                    Select Case bValueMetaTag(0)
+                    Select Case bNameMetaTag(0)
                         Case &H9
                             'gap start & number
                             If iLenMetaTag = 2 Then
                                 oGap = New eDonkeyFileGap
-                                oGap.GapStart = ValueHex(PrintHexByte(bTestBuffer))
-                                oGap.GapNumber = Val(Chr(bValueMetaTag(1)))
+                                oGap.GapStart = ValueHex(PrintHexByte(bValueMetaTag))
+                                oGap.GapNumber = Val(Chr(bNameMetaTag(1)))
                             ElseIf iLenMetaTag = 3 Then
                                 oGap = New eDonkeyFileGap
-                                oGap.GapStart = ValueHex(PrintHexByte(bTestBuffer))
-                                oGap.GapNumber = CInt(Chr(bValueMetaTag(1)) + Chr(bValueMetaTag(2)))
+                                oGap.GapStart = ValueHex(PrintHexByte(bValueMetaTag))
+                                oGap.GapNumber = CInt(Chr(bNameMetaTag(1)) + Chr(bNameMetaTag(2)))
                             End If
-                            iGapStart = ValueHex(PrintHexByte(bTestBuffer))
+                            iGapStart = ValueHex(PrintHexByte(bValueMetaTag))
                             If iGapStart < iFirstGapStart Then
                                 iFirstGapStart = iGapStart 'test premier gap
                             End If
                         Case &HA
                             'gap end
-                            iGapMissing = ValueHex(PrintHexByte(bTestBuffer)) - iGapStart
+                            iGapMissing = ValueHex(PrintHexByte(bValueMetaTag)) - iGapStart
                             iTotalMissing = iTotalMissing + iGapMissing
-                            oGap.GapEnd = ValueHex(PrintHexByte(bTestBuffer))
+                            oGap.GapEnd = ValueHex(PrintHexByte(bValueMetaTag))
                             oGap.GapBytesMissing = iGapMissing
                             mvarGaps.Add(oGap)
                     End Select
