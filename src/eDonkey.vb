@@ -159,7 +159,6 @@ Class eDonkeyPartFile
             FileClose(iFileNumber)
             Exit Function
         End If
-        Dim iPartialHash(0 To iNumberPartialHashes - 1)
         For iCounterGap = 0 To iNumberPartialHashes - 1
             ' bTmp16Bytes keeps its 16-byte size from the ReDim above, so each read takes exactly
             ' one hash.
