@@ -172,7 +172,7 @@ Friend Class Main_Renamed
         x = Nothing
     End Sub
     Public Sub Format_List()
-        Dim i, j, Taille As Object
+        Dim i, j As Object
         For i = 0 To List.Items.Count - 1
             For j = 1 To List.Items(i).SubItems.Count
                 If j = 1 Then List.Items(i).SubItems(j).Text = DispOctet(Val(List.Items(i).SubItems(j).Text))
@@ -339,7 +339,7 @@ Friend Class Main_Renamed
     End Sub
     Private Sub Open_TempDir_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Open_TempDir.Click
         Dim objShell
-        Dim saltaCmd, Doubleguillement
+        Dim Doubleguillement
         objShell = CreateObject("WScript.Shell")
         Doubleguillement = ControlChars.Quote
         objShell.Run(Doubleguillement & AppPath & Doubleguillement)
@@ -348,9 +348,9 @@ Friend Class Main_Renamed
         Dim Resultat As String
         Dim objFso = CreateObject("Scripting.FileSystemObject")
         Dim objFolder = objFso.GetFolder(AppPath)
-        Dim FileInactif, Deli
+        Dim FileInactif
         Dim Nbr As Object = 0, I
-        Dim tabFile(), Ts As String
+        Dim tabFile() As String
         For Each FileInactif In objFolder.Files
             ' These patterns match the logs and the copies written by AviPreview and Mp3Preview,
             ' whose names are the ".part" file followed by "(name).ext".
