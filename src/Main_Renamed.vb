@@ -232,8 +232,8 @@ Friend Class Main_Renamed
         ' A quote would end the quoted argument early, and cmd expands text between percent signs,
         ' so both are removed from the name used on the command line.
         Dim NomPreview As String = ToFileNamePart(Replace(PreviewFile, """", "")).Replace("%", "_")
-        Dim FichierEntree = Guillemet & TempFile & "(" & NomPreview & ").avi" & Guillemet
-        Dim FichierEntree2 As String = Guillemet & TempFile & Guillemet
+        Dim FichierPreview = Guillemet & TempFile & "(" & NomPreview & ").avi" & Guillemet
+        Dim FichierEntree As String = Guillemet & TempFile & Guillemet
         ' When the tool is missing, the instructions go into the log, which is then shown because
         ' no preview file is produced. Mode 2 is ForWriting with create enabled, and format 0 is
         ' ASCII.
@@ -254,8 +254,8 @@ Friend Class Main_Renamed
         ' quoted paths inside survive. The tool's output is appended to the log.
         Cmd = Cmd & Guillemet
         Cmd = Cmd & Guillemet & AppPath & "AviPreviewC.exe" & Guillemet
-        Cmd = Cmd & " " & FichierEntree2 & " "
-        Cmd = Cmd & FichierEntree
+        Cmd = Cmd & " " & FichierEntree & " "
+        Cmd = Cmd & FichierPreview
         ' Val turns the text boxes into numbers, so only numbers reach the command line.
         Cmd = Cmd & " -n " & Val(Preview_Sec.Text) & " -a"
         If Chk_Resolution.CheckState <> System.Windows.Forms.CheckState.Unchecked Then
@@ -268,7 +268,7 @@ Friend Class Main_Renamed
         ' Waits for the tool to finish so the preview file can be checked right after.
         Retour = objShell.Run(Cmd, 1, True)
         If objFso.FileExists(TempFile & "(" & NomPreview & ").avi") Then
-            objShell.Run(FichierEntree)
+            objShell.Run(FichierPreview)
         Else
             ' Mode 1 opens the log for reading.
             Dim Ws = objFso.OpenTextFile(TempFile & "-preview.Log", 1S)
