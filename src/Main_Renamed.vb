@@ -271,7 +271,7 @@ Friend Class Main_Renamed
             objShell.Run(FichierPreview)
         Else
             ' Mode 1 opens the log for reading.
-            Dim Ws = objFso.OpenTextFile(TempFile & "-preview.Log", 1S)
+            Dim Ws = objFso.OpenTextFile(TempFile & "-preview.Log", 1)
             If objFso.FileExists(TempFile & "-preview.Log") Then
                 RepCommande = MsgBox(Ws.ReadAll(), vbOKOnly, TempFile & "-preview.Log")
             End If
