@@ -311,7 +311,6 @@ Friend Class Main_Renamed
         ' Format_List has replaced the padded values with display text, so the list is rebuilt
         ' before sorting and formatted again only afterwards.
         Call Refresh_List()
-        Dim bFlag As Boolean = False
         Dim CL As New SortClass
         Try
             CL.column = eventArgs.Column
