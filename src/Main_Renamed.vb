@@ -118,7 +118,7 @@ Friend Class Main_Renamed
         Call Format_List()
     End Sub
     Sub Refresh_List()
-        Dim buffer As Boolean
+        Dim bRead As Boolean
         Dim sPercent As Object
         Dim x As New eDonkeyPartFile
         Dim y As New System.Windows.Forms.ListViewItem
@@ -140,11 +140,11 @@ Friend Class Main_Renamed
                 ' with it, so the extension is checked exactly here.
                 If Me.GetFileExtension(StrConv(Fi, vbLowerCase)) = "met" Then
                     ' The eMule format is tried first, and the older format only if that fails.
-                    buffer = x.GetInfosMule(Fi)
-                    If buffer = False Then
-                        buffer = x.GetInfos(Fi)
+                    bRead = x.GetInfosMule(Fi)
+                    If bRead = False Then
+                        bRead = x.GetInfos(Fi)
                     End If
-                    If buffer Then
+                    If bRead Then
 
                         y = New ListViewItem(x.FileName)
                         sPercent = Trim(Str(Int(x.SizeCopied / x.Size * 100)))
